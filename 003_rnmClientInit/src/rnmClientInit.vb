@@ -86,7 +86,7 @@ Module rnmClientInit
             AData.Mode = "Online"                 '運用モート
             Try
                 lpPrivName = "rnmMode"
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, "", Wk, Wk.Capacity, lpSecName)
+                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.Mode, Wk, Wk.Capacity, lpSecName)
 
                 AData.Mode = Wk.ToString
             Catch ex As Exception
@@ -95,7 +95,7 @@ Module rnmClientInit
             AData.IP = "127.0.0.1"
             Try
                 lpPrivName = "rnmIPAddress"                         'IPアトレス
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, "", Wk, Wk.Capacity, lpSecName)
+                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.IP, Wk, Wk.Capacity, lpSecName)
 
                 AData.IP = Wk.ToString
             Catch ex As Exception
@@ -103,7 +103,7 @@ Module rnmClientInit
             AData.Port = "49700"
             Try
                 lpPrivName = "rnmPortNo"                                'ホート番号=49700
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, "", Wk, Wk.Capacity, lpSecName)
+                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.Port, Wk, Wk.Capacity, lpSecName)
 
                 AData.Port = Wk.ToString
             Catch ex As Exception

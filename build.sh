@@ -1,0 +1,18 @@
+#!/usr/bin/env bash
+# Installs what is missing, builds every part into bin/ and runs the tests (under Xvfb).
+set -euo pipefail
+cd "$(dirname "$0")"
+need=""
+for p in mono-devel libmono-system-windows-forms4.0-cil libmono-sqlite4.0-cil xvfb xdotool xclip sqlite3 gcc; do
+  dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
+done
+if [ -n "$need" ]; then apt-get update && apt-get install -y $need; fi
+dotnet build rnm.slnx -nologo -v q
+gcc -shared -fPIC -O2 -o bin/libkernel32ini.so stubs/kernel32ini.c
+if [ -z "${DISPLAY:-}" ]; then
+  Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
+  export DISPLAY=:99
+  sleep 2
+fi
+export MONO_IOMAP=all
+mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/bin/Tests.dll -parallel none
