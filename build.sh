@@ -9,6 +9,8 @@ done
 if [ -n "$need" ]; then apt-get update && apt-get install -y $need; fi
 dotnet build rnm.slnx -nologo -v q
 gcc -shared -fPIC -O2 -o bin/libkernel32ini.so stubs/kernel32ini.c
+db=/usr/share/RenameWatcher/rnmDatabase.rnm
+if [ ! -f "$db" ]; then mkdir -p "$(dirname "$db")" && sqlite3 "$db" < 006_rnmRetriever/rnmDatabase.sql; fi
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
   export DISPLAY=:99

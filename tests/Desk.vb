@@ -7,12 +7,36 @@ Imports System.Runtime.InteropServices
 Module Desk
     Public ReadOnly BinPath As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     Public ReadOnly SettingsPath As String = "/usr/share/Software/RenameWatcher"
+    Public ReadOnly Database As String = "/usr/share/RenameWatcher/rnmDatabase.rnm"
+    Public ReadOnly Schema As String = Path.GetFullPath(Path.Combine(BinPath, "..", "006_rnmRetriever", "rnmDatabase.sql"))
+
+    ''' <summary>A new, empty database at file, made from the schema as the build makes it.</summary>
+    Public Sub NewDatabase(Optional ByVal file As String = Nothing)
+        If file Is Nothing Then file = Database
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        IO.File.Delete(file)
+        Run("sqlite3", "-init " & Schema & " " & file & " .quit")
+    End Sub
+
+    ''' <summary>What sqlite3 prints for query on the database: a line a row, columns split by |.</summary>
+    Public Function Sql(ByVal query As String) As String
+        Return Run("sqlite3", Database & " """ & query & """")
+    End Function
+
+    ''' <summary>Ends the processes whose command line holds name (programs another program started).</summary>
+    Public Sub EndStarted(ByVal name As String)
+        For Each id As String In Run("pgrep", "-f " & name).Split(New Char() {ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+            Finish(Process.GetProcessById(Integer.Parse(id)))
+        Next
+    End Sub
 
     Public Function Start(ByVal exe As String) As Process
         Dim info As New ProcessStartInfo("mono", exe)
         info.WorkingDirectory = BinPath
         info.UseShellExecute = False
         info.EnvironmentVariables("MONO_IOMAP") = "all"
+        info.EnvironmentVariables("MONO_PATH") = BinPath
+        info.EnvironmentVariables("LD_PRELOAD") = Path.Combine(BinPath, "libkernel32ini.so")
         Return Process.Start(info)
     End Function
 
