@@ -48,7 +48,7 @@ Partial Public Class frmConsole
     Friend WithEvents chkOMS As System.Windows.Forms.CheckBox
     Friend WithEvents lbOther As System.Windows.Forms.ListBox
     Friend WithEvents chkDetail As System.Windows.Forms.CheckBox
-    Private Sub frmConsole_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmConsole_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         ' These key names must match the ones read in frmConsole_Load. Values are stored as text
         ' and parsed back with Integer.Parse.
@@ -65,7 +65,7 @@ Partial Public Class frmConsole
         SetReg("Software\RenameWatcher\Console", "CalcM", ConsoleData.CalcM.ToString)
 
     End Sub
-    Private Sub frmConsole_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmConsole_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
 
         ' Client installations get the read-only view. The registration, delete and real-name
@@ -145,7 +145,7 @@ Partial Public Class frmConsole
 
     End Sub
 
-    Private Sub frmConsole_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmConsole_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ReDraw()
     End Sub
     Private Sub ReDraw()
