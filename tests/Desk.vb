@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices
-
 ''' <summary>
 ''' Drives the built programs in bin/ as a user does: each runs as its own Mono process under
 ''' Xvfb, its windows are found by name and clicked and typed into with xdotool.

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' The database rules the server side rests on, through rnmRetriever's own DBFunctionRnmR and
 ''' MultiDBFunction over the Jet stand-in, with dates written as the programs write them.

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>The settings rules every part rests on, through rnmServerInit's own RegAccess7.</summary>
 Public Class RegAccess7Tests
     Private ReadOnly RegAccess7 As Type = Assembly.LoadFrom(Path.Combine(BinPath, "rnmServerInit.exe")).GetType("rnmServerInit.RegAccess7")

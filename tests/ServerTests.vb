@@ -1,6 +1,3 @@
-Imports System.Net.Sockets
-Imports System.Text
-
 ''' <summary>rnmRetriever and rnmOldDataCleanUp run as their users run them, on the real database.</summary>
 Public Class ServerTests
     Private Const Port As Integer = 50123
