@@ -2,7 +2,7 @@
 ''' rnmConsole's frmConsole as its main builds it, on a database the test fills: the test clicks
 ''' its controls, answers its message boxes with xdotool and reads its lists.
 ''' </summary>
-Public Class ConsoleTests
+Partial Public Class ConsoleTests
     Implements IDisposable
 
     Private Shared ReadOnly ConsoleProgram As Assembly = Assembly.LoadFrom(Path.Combine(BinPath, "rnmConsole.exe"))
@@ -21,6 +21,10 @@ Public Class ConsoleTests
         Record("R", "2027-01-01 00:00:00", "alice", "pc1", "/d/next.doc", "/d/next.txt")
         WriteSettings("Console", "DispIndex=0", "DispToY=2026", "DispToM=12")
     End Sub
+
+    Private Shared Function Db(ByVal query As String) As String
+        Return Run("sqlite3", Path.Combine(Folder, "rnmDatabase.rnm") & " """ & query & """")
+    End Function
 
     Private Shared Sub Fill(ByVal ParamArray statements() As String)
         Run("sqlite3", Path.Combine(Folder, "rnmDatabase.rnm") & " """ & String.Join("; ", statements) & """")
@@ -41,6 +45,7 @@ Public Class ConsoleTests
     Private Sub Open(Optional ByVal warningCount As Integer = 1000)
         SetField("ServerData", "DBPath", Folder)
         SetField("ServerData", "DBName", "rnmDatabase")
+        SetField("ServerData", "ApPath", BinPath)
         SetField("ConsoleData", "WarningCount", warningCount)
         SetField("ConsoleData", "ClientInstall", "")
         SetField("ConsoleData", "UserAssignKind", 0)
@@ -54,8 +59,9 @@ Public Class ConsoleTests
         If Form IsNot Nothing AndAlso Not Form.IsDisposed Then Form.Close()
     End Sub
 
-    Private Function Ctl(Of T)(ByVal name As String) As T
-        Return CType(Form.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form), T)
+    Private Function Ctl(Of T)(ByVal name As String, Optional ByVal owner As Form = Nothing) As T
+        If owner Is Nothing Then owner = Form
+        Return CType(owner.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), T)
     End Function
 
     ''' <summary>Clicks a button of the form and answers the message boxes it opens, in order.</summary>
@@ -66,31 +72,42 @@ Public Class ConsoleTests
                                                   Next
                                               End Sub)
         answering.Start()
-        Ctl(Of Button)(button).PerformClick()
+        Dim clicked As Object = Form.GetType().GetProperty(button, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+        clicked.PerformClick()
         Assert.True(answering.Join(30000))
+    End Sub
+
+    ''' <summary>Clicks a button or menu item of the form and, on the dialog it opens, runs act.</summary>
+    Private Sub OnDialog(ByVal item As String, ByVal dialogName As String, ByVal act As Action(Of Form), ByVal ParamArray answers() As String)
+        Dim acting As New Threading.Thread(
+            Sub()
+                Dim dialog As Form = Nothing
+                WaitFor(Function()
+                            dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = dialogName OrElse f.GetType().Name = dialogName)
+                            Return dialog IsNot Nothing AndAlso dialog.Visible
+                        End Function)
+                dialog.Invoke(Sub() act(dialog))
+                For Each answer As String In answers
+                    Click(FindWindow(answer))
+                Next
+            End Sub)
+        acting.Start()
+        Dim clicked As Object = Form.GetType().GetProperty(item, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+        clicked.PerformClick()
+        Assert.True(acting.Join(30000))
     End Sub
 
     ''' <summary>Opens the user (machine) choice and sets it: kind 1 with the names to check, 2 or 3.</summary>
     Private Sub Choose(ByVal button As String, ByVal kind As Integer, ByVal ParamArray names() As String)
-        Dim choosing As New Threading.Thread(
-            Sub()
-                Dim dialog As Form = Nothing
-                WaitFor(Function()
-                            dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "frmAssign")
-                            Return dialog IsNot Nothing AndAlso dialog.Visible
-                        End Function)
-                dialog.Invoke(Sub()
-                                  Dim list As CheckedListBox = CType(dialog.Controls("clbNames"), CheckedListBox)
-                                  For Each n As String In names
-                                      list.SetItemChecked(list.Items.IndexOf(n), True)
-                                  Next
-                                  CType(dialog.Controls("rbKind" & kind), RadioButton).Checked = True
-                                  CType(dialog.Controls("btnOK"), Button).PerformClick()
-                              End Sub)
-            End Sub)
-        choosing.Start()
-        Ctl(Of Button)(button).PerformClick()
-        Assert.True(choosing.Join(30000))
+        OnDialog(button, "frmAssign",
+                 Sub(dialog)
+                     Dim list As CheckedListBox = CType(dialog.Controls("clbNames"), CheckedListBox)
+                     For Each n As String In names
+                         list.SetItemChecked(list.Items.IndexOf(n), True)
+                     Next
+                     CType(dialog.Controls("rbKind" & kind), RadioButton).Checked = True
+                     CType(dialog.Controls("btnOK"), Button).PerformClick()
+                 End Sub)
     End Sub
 
     Private Function Lines(ByVal list As String) As String()

@@ -48,14 +48,20 @@ Namespace System.Data.OleDb
 
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
+        Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New(ByVal commandText As String, ByVal connection As OleDbConnection)
             Me.CommandText = commandText
             Me.Connection = connection
         End Sub
 
+        ''' <summary>The command as SQLite runs it; the parameters (? in the text) go in their order.</summary>
         Private Function ToSqlite() As SqliteCommand
-            Return New SqliteCommand(Jet.Translate(CommandText, Connection.Sqlite), Connection.Sqlite)
+            Dim command As New SqliteCommand(Jet.Translate(CommandText, Connection.Sqlite), Connection.Sqlite)
+            For Each value As Object In Parameters
+                command.Parameters.Add(New SqliteParameter With {.Value = If(TypeOf value Is Date, CDate(value).ToString(Jet.DateFormat, CultureInfo.InvariantCulture), value)})
+            Next
+            Return command
         End Function
 
         Public Function ExecuteReader() As OleDbDataReader
@@ -69,6 +75,15 @@ Namespace System.Data.OleDb
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
+    End Class
+
+    ''' <summary>The values of a command's parameters, in the order of the ? they stand for.</summary>
+    Public Class OleDbParameterCollection
+        Inherits Collections.Generic.List(Of Object)
+
+        Public Sub AddWithValue(ByVal parameterName As String, ByVal value As Object)
+            Add(value)
         End Sub
     End Class
 
