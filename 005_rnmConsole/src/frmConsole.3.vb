@@ -145,12 +145,14 @@ Partial Public Class frmConsole
     End Function
 
     Private Sub ButtonUserAssign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonUserAssign.Click
-        Dim fm As New frmAssign(True)
-        If fm.ShowDialog(Me) = DialogResult.OK Then lblUserAssign.Text = fm.Choice
+        Using fm As New frmAssign(True)
+            If fm.ShowDialog(Me) = DialogResult.OK Then lblUserAssign.Text = fm.Choice
+        End Using
     End Sub
 
     Private Sub ButtonMachineAssign_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonMachineAssign.Click
-        Dim fm As New frmAssign(False)
-        If fm.ShowDialog(Me) = DialogResult.OK Then lblMachineAssign.Text = fm.Choice
+        Using fm As New frmAssign(False)
+            If fm.ShowDialog(Me) = DialogResult.OK Then lblMachineAssign.Text = fm.Choice
+        End Using
     End Sub
 End Class

@@ -10,27 +10,30 @@ Partial Public Class frmConsole
     End Function
 
     Private Sub MenuItemBusyo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemBusyo.Click
-        Dim fm As New frmSection
-        fm.ShowDialog(Me)
+        Using fm As New frmSection
+            fm.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub MenuMember_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuUserList.Click, MenuItemMember.Click, MenuUserRealName.Click, MenuMachineList.Click, マシン登録ToolStripMenuItem.Click, MenuMachineRealName.Click
         Dim Menu() As ToolStripMenuItem = {MenuUserList, MenuItemMember, MenuUserRealName, MenuMachineList, マシン登録ToolStripMenuItem, MenuMachineRealName}
         Dim i As Integer = Array.IndexOf(Menu, sender)
-        Dim fm As New frmMember(i < 3, i Mod 3)
-        fm.ShowDialog(Me)
+        Using fm As New frmMember(i < 3, i Mod 3)
+            fm.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub MenuItemWNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemWNo.Click
-        Dim fm As New frmInput("警告表示数変更", {"警告表示数（件）"}, {WarningCount.ToString})
-        If fm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-        Dim Count As Integer
-        If Not Integer.TryParse(fm.Value(0), Count) OrElse Count < 1 Then
-            MsgBox("警告表示数は1以上の数値で指定して下さい。", , "rnmConsole")
-            Exit Sub
-        End If
-        WarningCount = Count
-        SetReg("Software\RenameWatcher\Console", "WarningCount", Count.ToString)
+        Using fm As New frmInput("警告表示数変更", {"警告表示数（件）"}, {WarningCount.ToString})
+            If fm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim Count As Integer
+            If Not Integer.TryParse(fm.Value(0), Count) OrElse Count < 1 Then
+                MsgBox("警告表示数は1以上の数値で指定して下さい。", , "rnmConsole")
+                Exit Sub
+            End If
+            WarningCount = Count
+            SetReg("Software\RenameWatcher\Console", "WarningCount", Count.ToString)
+        End Using
     End Sub
 
     Private Sub MenuItemDeleteCondition_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDeleteCondition.Click
@@ -40,18 +43,19 @@ Partial Public Class frmConsole
         For i As Integer = 0 To 2
             If Values(i) = "" Then Values(i) = Defaults(i)
         Next
-        Dim fm As New frmInput("データ自動削除稼動条件設定", {"実行時刻（0～23時）", "実行曜日（0:毎日 1:日曜日～7:土曜日）", "削除するデータ（何ヶ月より前）"}, Values)
-        If fm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
-        Dim Hour, Day, Months As Integer
-        If Not Integer.TryParse(fm.Value(0), Hour) OrElse Hour < 0 OrElse Hour > 23 OrElse _
-           Not Integer.TryParse(fm.Value(1), Day) OrElse Day < 0 OrElse Day > 7 OrElse _
-           Not Integer.TryParse(fm.Value(2), Months) OrElse Months < 1 Then
-            MsgBox("時刻は0～23、曜日は0～7、月数は1以上で指定して下さい。", , "rnmConsole")
-            Exit Sub
-        End If
-        SetReg(RegKey, RegTimerTime, Hour.ToString)
-        SetReg(RegKey, RegTimerDay, Day.ToString)
-        SetReg(RegKey, RegTimerMonth, Months.ToString)
+        Using fm As New frmInput("データ自動削除稼動条件設定", {"実行時刻（0～23時）", "実行曜日（0:毎日 1:日曜日～7:土曜日）", "削除するデータ（何ヶ月より前）"}, Values)
+            If fm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim Hour, Day, Months As Integer
+            If Not Integer.TryParse(fm.Value(0), Hour) OrElse Hour < 0 OrElse Hour > 23 OrElse _
+               Not Integer.TryParse(fm.Value(1), Day) OrElse Day < 0 OrElse Day > 7 OrElse _
+               Not Integer.TryParse(fm.Value(2), Months) OrElse Months < 1 Then
+                MsgBox("時刻は0～23、曜日は0～7、月数は1以上で指定して下さい。", , "rnmConsole")
+                Exit Sub
+            End If
+            SetReg(RegKey, RegTimerTime, Hour.ToString)
+            SetReg(RegKey, RegTimerDay, Day.ToString)
+            SetReg(RegKey, RegTimerMonth, Months.ToString)
+        End Using
     End Sub
 
     Private Sub MenuItemDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItemDelete.Click
@@ -79,9 +83,10 @@ Partial Public Class frmConsole
     End Sub
 
     Private Sub プレビューZToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles プレビューZToolStripMenuItem.Click
-        Dim Preview As New PrintPreviewDialog
-        Preview.Document = PrintDocument1
-        Preview.ShowDialog(Me)
+        Using Preview As New PrintPreviewDialog
+            Preview.Document = PrintDocument1
+            Preview.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub 印刷PToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 印刷PToolStripMenuItem.Click

@@ -29,7 +29,10 @@ Public Class frmMember
     End Sub
 
     Private Sub frmMember_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If DBFunctionRnmR.DBOpen(DBFunctionRnmR.cn1, DBName, DBPath, "120") = False Then Close()
+        If DBFunctionRnmR.DBOpen(DBFunctionRnmR.cn1, DBName, DBPath, "120") = False Then
+            Close()
+            Exit Sub
+        End If
         Using dr As OleDbDataReader = New OleDbCommand("SELECT SectionID, SectionName FROM SectionInfo ORDER BY SectionID", DBFunctionRnmR.cn1).ExecuteReader()
             While dr.Read()
                 SectionIDs.Add(dr.GetInt32(0))

@@ -17,7 +17,10 @@ Public Class frmSection
     End Sub
 
     Private Sub frmSection_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        If DBFunctionRnmR.DBOpen(DBFunctionRnmR.cn1, DBName, DBPath, "110") = False Then Close()
+        If DBFunctionRnmR.DBOpen(DBFunctionRnmR.cn1, DBName, DBPath, "110") = False Then
+            Close()
+            Exit Sub
+        End If
         ShowSections()
     End Sub
 
