@@ -33,12 +33,7 @@ Public Class frmMember
             Close()
             Exit Sub
         End If
-        Using dr As OleDbDataReader = New OleDbCommand("SELECT SectionID, SectionName FROM SectionInfo ORDER BY SectionID", DBFunctionRnmR.cn1).ExecuteReader()
-            While dr.Read()
-                SectionIDs.Add(dr.GetInt32(0))
-                cmbSection.Items.Add(dr.GetString(1))
-            End While
-        End Using
+        frmSection.ReadSections(SectionIDs, cmbSection.Items)
         ShowNames()
     End Sub
 

@@ -29,12 +29,17 @@ Public Class frmSection
     End Sub
 
     Private Sub ShowSections()
-        lbSections.Items.Clear()
+        ReadSections(IDs, lbSections.Items)
+    End Sub
+
+    ' 部署の一覧（ID 順）を IDs と Names に読み込む（接続 cn1 は開いていること）
+    Friend Shared Sub ReadSections(ByVal IDs As List(Of Integer), ByVal Names As IList)
         IDs.Clear()
+        Names.Clear()
         Using dr As OleDbDataReader = New OleDbCommand("SELECT SectionID, SectionName FROM SectionInfo ORDER BY SectionID", DBFunctionRnmR.cn1).ExecuteReader()
             While dr.Read()
                 IDs.Add(dr.GetInt32(0))
-                lbSections.Items.Add(dr.GetString(1))
+                Names.Add(dr.GetString(1))
             End While
         End Using
     End Sub
