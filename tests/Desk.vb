@@ -42,16 +42,6 @@ Module Desk
         Return Process.Start(info)
     End Function
 
-    ''' <summary>
-    ''' Starts rnmRetriever. For its first second it looks for rnmOldDataCleanUp among all processes
-    ''' (twice), and Mono throws when one of them ends meanwhile: the test starts none then.
-    ''' </summary>
-    Public Function StartRetriever() As Process
-        Dim p As Process = Start("rnmRetriever.exe")
-        Threading.Thread.Sleep(3000)
-        Return p
-    End Function
-
     Public Sub Finish(ByVal p As Process)
         If Not p.HasExited Then p.Kill()
         p.WaitForExit()

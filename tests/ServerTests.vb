@@ -34,7 +34,7 @@ Public Class ServerTests
     Public Sub RetrieverStoresRecordsAndEachUserOnce()
         NewDatabase()
         WriteSettings("Server", "PortNo=" & Port)
-        Dim p As Process = StartRetriever()
+        Dim p As Process = Start("rnmRetriever.exe")
         Try
             Dim moment As New Date(2026, 12, 31, 23, 59, 58)
             Send(Port, RecordLine("C", "bob", moment, "/data/x.txt").Replace(moment.ToString(), "not a date"))

@@ -19,19 +19,9 @@ Public Class WatcherTests
         WriteSettings("Client", lines.ToArray())
     End Sub
 
-    ''' <summary>
-    ''' Starts the watcher and waits until its form has loaded. For its first ten seconds it looks
-    ''' for rnmStab among all processes, and Mono throws when one of them ends meanwhile: the test
-    ''' starts none then. Now and then Mono fails to open the X display after that search
-    ''' (README): the test then starts the watcher again.
-    ''' </summary>
+    ''' <summary>Starts the watcher and waits until its form has loaded (after its wait for rnmStab).</summary>
     Private Function StartWatcher() As Process
-        Dim p As Process = Nothing
-        For attempt As Integer = 1 To 3
-            p = Start("rnmWatcher.exe")
-            Threading.Thread.Sleep(12000)
-            If Not p.HasExited Then Exit For
-        Next
+        Dim p As Process = Start("rnmWatcher.exe")
         FindWindow("rnmWatcher", 30)
         Threading.Thread.Sleep(1000)
         Return p
@@ -48,7 +38,9 @@ Public Class WatcherTests
     <Fact>
     Public Sub WatcherSendsEachOperationAndEndsOnRequest()
         ClientSettings("Mode=Online")
-        Dim retriever As Process = StartRetriever()
+        ' Short processes come and go while both programs look for their helpers, as on a busy machine.
+        Dim busy As Process = Process.Start("bash", "-c 'end=$((SECONDS+20)); while [ $SECONDS -lt $end ]; do /bin/true; done'")
+        Dim retriever As Process = Start("rnmRetriever.exe")
         Dim watcher As Process = Nothing
         Try
             watcher = StartWatcher()
@@ -72,7 +64,7 @@ Public Class WatcherTests
             WaitFor(Function() Run("pgrep", "-f rnmStab") = "")
             Assert.Equal("0", Setting("Client", "EndRequest"))
         Finally
-            EndAll(watcher, retriever)
+            EndAll(watcher, retriever, busy)
         End Try
     End Sub
 
@@ -86,7 +78,7 @@ Public Class WatcherTests
             WaitFor(Function() Setting("Client", "ErrEnd") = "1")
             Assert.Equal("Offline", Setting("Client", "Mode"))
             Assert.Contains(Folder & "/kept.txt", File.ReadAllText(WorkFile))
-            retriever = StartRetriever()
+            retriever = Start("rnmRetriever.exe")
             WaitFor(Function() Sql("SELECT COUNT(*) FROM AccessInfo WHERE FileName = '" & Folder & "/kept.txt'") <> "0", 60)
             Assert.Equal("Online", Setting("Client", "Mode"))
         Finally
@@ -97,7 +89,7 @@ Public Class WatcherTests
     <Fact>
     Public Sub LocalModeKeepsTheWorkFileAndASwitchedOffKindGivesNoRecord()
         ClientSettings("Mode=Local", "RenameWatch=0")
-        Dim retriever As Process = StartRetriever()
+        Dim retriever As Process = Start("rnmRetriever.exe")
         Dim watcher As Process = Nothing
         Try
             watcher = StartWatcher()

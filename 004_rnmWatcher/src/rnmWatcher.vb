@@ -131,11 +131,15 @@ Module rnmWatcher
 
         ProcessAliveCheck = False
         For Each sys In ps
-            If sys.ProcessName = Mid(myName, 1, ExeLength - 4) Then
-                ProcessID = sys.Id
-                ProcessAliveCheck = True
-                Exit For
-            End If
+            Try
+                If sys.ProcessName = Mid(myName, 1, ExeLength - 4) Then
+                    ProcessID = sys.Id
+                    ProcessAliveCheck = True
+                    Exit For
+                End If
+            Catch ex As InvalidOperationException
+                '一覧を取った後に終了したプロセスは対象外
+            End Try
         Next
 
     End Function

@@ -411,11 +411,15 @@ Module rnmRetriever
 
         ProcessAliveCheck = False
         For Each p In ps
-            If p.ProcessName = Mid(myName, 1, ExeLength - 4) Then
-                ProcessID = p.Id
-                ProcessAliveCheck = True
-                Exit For
-            End If
+            Try
+                If p.ProcessName = Mid(myName, 1, ExeLength - 4) Then
+                    ProcessID = p.Id
+                    ProcessAliveCheck = True
+                    Exit For
+                End If
+            Catch exp As InvalidOperationException
+                '一覧を取った後に終了したプロセスは対象外
+            End Try
         Next
     End Function
 
