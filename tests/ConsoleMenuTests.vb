@@ -142,23 +142,21 @@ Partial Public Class ConsoleTests
     End Sub
 
     <Fact>
-    Public Sub PrintingPutsTheListsLinesOnPages()
+    Public Sub PrintingPutsTheListsLinesOnThePrintersPages()
         Fill("WITH RECURSIVE n(i) AS (SELECT 1 UNION ALL SELECT i + 1 FROM n WHERE i < 40) INSERT INTO AccessInfo (Kind, CreateDate, UpdateDate, DeleteDate, FileName, FileSize, UserName, MachineName, IR, DR, BR, OparationDate) SELECT 'C', '2026-12-05 00:00:00', '2026-12-05 00:00:00', '2026-12-05 00:00:00', '/d/many' || i, 0, 'carol', 'pc3', 0, '2026-12-05 00:00:00', 0, '2026-12-05 00:00:00' FROM n")
         Open()
         ClickAnswering("btnReRead", "Yes")
-        Dim document As Drawing.Printing.PrintDocument = Ctl(Of Drawing.Printing.PrintDocument)("PrintDocument1")
-        Dim raise As Func(Of String, EventArgs, Object) = Function(name, e) document.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(document, {e})
-        ' No printer here: the pages go to a bitmap, as a preview would draw them.
-        Dim page As New Drawing.Bitmap(850, 1100)
-        Dim pages As Integer = 0
-        raise("OnBeginPrint", New Drawing.Printing.PrintEventArgs)
-        Dim args As Drawing.Printing.PrintPageEventArgs
-        Do
-            args = New Drawing.Printing.PrintPageEventArgs(Drawing.Graphics.FromImage(page), New Drawing.Rectangle(100, 100, 650, 900), New Drawing.Rectangle(0, 0, 850, 1100), Nothing)
-            raise("OnPrintPage", args)
-            pages += 1
-        Loop While args.HasMorePages AndAlso pages < 10
-        Assert.Equal(2, pages)
+        ' The pages go to the PDF printer that build.sh sets up, into ~/PDF.
+        Dim printed As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim before As Date = Now.AddSeconds(-1)
+        ClickAnswering("印刷PToolStripMenuItem", "OK")
+        Dim pdf As String = Nothing
+        WaitFor(Function()
+                    pdf = If(Directory.Exists(printed), Directory.GetFiles(printed, "*.pdf").FirstOrDefault(Function(f) IO.File.GetLastWriteTime(f) > before), Nothing)
+                    Return pdf IsNot Nothing AndAlso Run("pdfinfo", pdf).Contains("Pages:")
+                End Function, 60)
+        Assert.Matches("Pages: +2\b", Run("pdfinfo", pdf))
+        Assert.Contains(Lines("lbIchiran")(1).Trim(), Run("pdftotext", pdf & " -"))
     End Sub
 
     <Fact>

@@ -3,10 +3,6 @@
 ''' Xvfb, its windows are found by name and clicked and typed into with xdotool.
 ''' </summary>
 Module Desk
-    ' Windows Forms opens its X display once a process. Under Mono that now and then fails
-    ' ('Could not open display') once the process has used System.Diagnostics.Process, so the
-    ' test process opens it first, before any test starts a program.
-    Private ReadOnly DisplayOpened As Boolean = New Form().IsDisposed
     Public ReadOnly BinPath As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     Public ReadOnly SettingsPath As String = "/usr/share/Software/RenameWatcher"
     Public ReadOnly Database As String = "/usr/share/RenameWatcher/rnmDatabase.rnm"
