@@ -156,7 +156,11 @@ Partial Public Class ConsoleTests
                     Return pdf IsNot Nothing AndAlso Run("pdfinfo", pdf).Contains("Pages:")
                 End Function, 60)
         Assert.Matches("Pages: +2\b", Run("pdfinfo", pdf))
-        Assert.Contains(Lines("lbIchiran")(1).Trim(), Run("pdftotext", pdf & " -"))
+        ' pdftotext writes each run of spaces as one.
+        Dim printedLines As String() = Run("pdftotext", pdf & " -").Split(ChrW(10)).Select(Function(l) RegularExpressions.Regex.Replace(l.Trim(), "\s+", " ")).ToArray()
+        For Each line As String In Lines("lbIchiran")
+            Assert.Contains(RegularExpressions.Regex.Replace(line.Trim(), "\s+", " "), printedLines)
+        Next
     End Sub
 
     <Fact>

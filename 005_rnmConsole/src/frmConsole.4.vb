@@ -101,10 +101,12 @@ Partial Public Class frmConsole
 
     ''' <summary>Prints the lines of the current tab's list, as many as fit on each page.</summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
-        Dim y As Single = e.MarginBounds.Top
+        ' ページはポイントで組む（MarginBounds は 1/100 インチ）
+        e.Graphics.PageUnit = Drawing.GraphicsUnit.Point
+        Dim y As Single = e.MarginBounds.Top * 72 / 100
         Dim Height As Single = lbIchiran.Font.GetHeight(e.Graphics)
-        Do While PrintLine < PrintLines.Length AndAlso y + Height <= e.MarginBounds.Bottom
-            e.Graphics.DrawString(PrintLines(PrintLine), lbIchiran.Font, Drawing.Brushes.Black, e.MarginBounds.Left, y)
+        Do While PrintLine < PrintLines.Length AndAlso y + Height <= e.MarginBounds.Bottom * 72 / 100
+            e.Graphics.DrawString(PrintLines(PrintLine), lbIchiran.Font, Drawing.Brushes.Black, e.MarginBounds.Left * 72 / 100, y)
             y = y + Height
             PrintLine = PrintLine + 1
         Loop
