@@ -23,7 +23,9 @@ Module RegAccess7
     Private Sub PutIni(ByVal ApName As String, ByVal KeyName As String, ByVal Param As String, ByVal Filename As String, ByRef Rslt As Boolean)
         Rslt = True
         Try
-            WritePrivateProfileString(ApName, KeyName, Param, Filename)
+            If WritePrivateProfileString(ApName, KeyName, Param, Filename) = 0 Then
+                Rslt = False
+            End If
         Catch ex As Exception
             Rslt = False
         End Try
@@ -81,7 +83,7 @@ Module RegAccess7
         Try
             Dim Rule As FileSystemAccessRule
             Dim Acl As FileSecurity = fi.GetAccessControl()
-            Rule = New FileSystemAccessRule("Everyone", FileSystemRights.FullControl, AccessControlType.Allow)
+            Rule = New FileSystemAccessRule(New Security.Principal.SecurityIdentifier(Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing), FileSystemRights.Read Or FileSystemRights.Write, AccessControlType.Allow)
             Acl.AddAccessRule(Rule)
             fi.SetAccessControl(Acl)
         Catch ex As Exception
@@ -110,6 +112,9 @@ Module RegAccess7
     Public Function DeleteRegX(ByRef key As String, ByRef nm As String) As Boolean
         Dim Result As Boolean
         Dim Reg As RegistryKey = Registry.CurrentUser.OpenSubKey(key, True)
+        If Reg Is Nothing Then
+            Return True
+        End If
         Reg.DeleteValue(nm, False)
         Reg.DeleteSubKey(nm, False)
         Result = True

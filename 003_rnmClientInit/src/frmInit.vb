@@ -8,7 +8,7 @@ Public Class frmInit
         IP = txtIP.Text
 
         Dim PortCount As Integer
-        If (txtPort.Text = "" Or IsNumeric(txtPort.Text) = False) Then
+        If (txtPort.Text = "" Or IsNumeric(txtPort.Text) = False Or Integer.TryParse(txtPort.Text, PortCount) = False) Then
             MsgBox("ポート番号の指定が正しくありません。", MsgBoxStyle.OkOnly, "rnmClientInit")
             Exit Sub
         End If
