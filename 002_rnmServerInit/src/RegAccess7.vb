@@ -44,6 +44,9 @@ Module RegAccess7
         Rslt = True
         Try
             rtn = WritePrivateProfileString(ApName, KeyName, Param, Filename)
+            If rtn = 0 Then
+                Rslt = False
+            End If
         Catch ex As Exception
             Rslt = False
         End Try
@@ -67,8 +70,8 @@ Module RegAccess7
             'アクセスコントロールを取得する
             Dim dirAcs As System.Security.AccessControl.FileSecurity = dirI.GetAccessControl()
             '新しいアクセス権限を作成する
-            Dim rule As New System.Security.AccessControl.FileSystemAccessRule("Everyone", _
-                        System.Security.AccessControl.FileSystemRights.FullControl, _
+            Dim rule As New System.Security.AccessControl.FileSystemAccessRule(New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing), _
+                        System.Security.AccessControl.FileSystemRights.Read Or System.Security.AccessControl.FileSystemRights.Write, _
                         System.Security.AccessControl.AccessControlType.Allow)
             'アクセス権限を追加する
             dirAcs.AddAccessRule(rule)
@@ -133,6 +136,10 @@ Module RegAccess7
     Function DeleteRegX(ByRef key As String, ByRef nm As String) As Boolean
         Dim regKey As Microsoft.Win32.RegistryKey
         regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key, True)
+        If regKey Is Nothing Then
+            DeleteRegX = True
+            Exit Function
+        End If
         regKey.DeleteValue(nm, False)
         regKey.DeleteSubKey(nm, False)
         DeleteRegX = True
