@@ -8,12 +8,17 @@ Public Class ServerTests
         Return String.Join(vbTab, kind, d, d, d, "/", "", "ext4", "", fileName, "12", user, "pc1", "0", d, "N", "", "", d, newFileName)
     End Function
 
-    ''' <summary>Sends a line as the watcher does and returns the answer ("" moment the server closed).</summary>
-    Public Shared Function Send(ByVal port As Integer, ByVal line As String) As String
+    ''' <summary>
+    ''' Sends a line as the watcher does and returns the answer ("" moment the server closed);
+    ''' with splitAt, the bytes from there go 0.3 s after the rest.
+    ''' </summary>
+    Public Shared Function Send(ByVal port As Integer, ByVal line As String, Optional ByVal splitAt As Integer = 0) As String
         WaitFor(Function() Listening(port))
         Using tcp As New TcpClient("127.0.0.1", port)
             Dim bytes As Byte() = Encoding.UTF8.GetBytes(line)
-            tcp.GetStream().Write(bytes, 0, bytes.Length)
+            tcp.GetStream().Write(bytes, 0, splitAt)
+            If splitAt > 0 Then Threading.Thread.Sleep(300)
+            tcp.GetStream().Write(bytes, splitAt, bytes.Length - splitAt)
             Dim answer(4096) As Byte
             Return Encoding.UTF8.GetString(answer, 0, tcp.GetStream().Read(answer, 0, answer.Length))
         End Using
@@ -44,6 +49,29 @@ Public Class ServerTests
                          Sql("SELECT Kind, FileName, NewFileName, UserName, MachineName, OparationDate FROM AccessInfo ORDER BY Rno"))
             Assert.Equal("alice|0", Sql("SELECT UserName, SectionCode FROM UserInfo"))
             Assert.Equal("pc1|0", Sql("SELECT MachineName, SectionCode FROM MachineInfo"))
+
+            ' A record that arrives in two parts is stored whole.
+            Assert.Equal("OK", Send(Port, RecordLine("C", "alice", moment, "/data/split.txt"), 40))
+            Assert.Equal("alice|pc1", Sql("SELECT UserName, MachineName FROM AccessInfo WHERE FileName = '/data/split.txt'"))
+            ' Clients that connect at once each get their answer.
+            Dim clients As TcpClient() = Enumerable.Range(0, 5).Select(Function(i) New TcpClient("127.0.0.1", Port) With {.ReceiveTimeout = 10000}).ToArray()
+            For i As Integer = 0 To 4
+                Dim bytes As Byte() = Encoding.UTF8.GetBytes(RecordLine("C", "alice", moment, "/data/at-once" & i))
+                clients(i).GetStream().Write(bytes, 0, bytes.Length)
+            Next
+            For Each c As TcpClient In clients
+                Dim answer(16) As Byte
+                Assert.Equal("OK", Encoding.UTF8.GetString(answer, 0, c.GetStream().Read(answer, 0, answer.Length)))
+                c.Close()
+            Next
+            Assert.Equal("5", Sql("SELECT COUNT(*) FROM AccessInfo WHERE FileName LIKE '/data/at-once%'"))
+            ' A record the database cannot take is not answered OK, so the watcher keeps it.
+            File.Move(Database, Database & ".away")
+            Try
+                Assert.NotEqual("OK", Send(Port, RecordLine("C", "alice", moment, "/data/kept.txt")))
+            Finally
+                File.Move(Database & ".away", Database)
+            End Try
             Assert.NotEqual("", Run("pgrep", "-f rnmOldDataCleanUp"))
 
             WriteSettings("Server", "PortNo=" & Port, "EndRequest=1")

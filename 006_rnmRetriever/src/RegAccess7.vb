@@ -47,7 +47,9 @@ Module RegAccess7
 
         Rslt = True
         Try
-            Call WritePrivateProfileString(ApName, KeyName, Param, Filename)
+            If WritePrivateProfileString(ApName, KeyName, Param, Filename) = 0 Then
+                Rslt = False
+            End If
         Catch ex As Exception
             Rslt = False
         End Try
@@ -127,8 +129,8 @@ Module RegAccess7
             Dim rule As System.Security.AccessControl.FileSystemAccessRule
             Dim fs As System.Security.AccessControl.FileSecurity = fileInfo.GetAccessControl()
 
-            rule = New System.Security.AccessControl.FileSystemAccessRule("Everyone", _
-                              System.Security.AccessControl.FileSystemRights.FullControl, _
+            rule = New System.Security.AccessControl.FileSystemAccessRule(New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing), _
+                              System.Security.AccessControl.FileSystemRights.Read Or System.Security.AccessControl.FileSystemRights.Write, _
                               System.Security.AccessControl.AccessControlType.Allow)
 
             fs.AddAccessRule(rule)
@@ -168,6 +170,11 @@ Module RegAccess7
     Public Function DeleteRegX(ByRef key As String, ByRef nm As String) As Boolean
         ' Open a subKey as read/write
         Dim wkkey As RegistryKey = Registry.CurrentUser.OpenSubKey(key, True)
+
+        ' A missing key holds no value to delete.
+        If wkkey Is Nothing Then
+            Return True
+        End If
 
         ' Delete the value.
         wkkey.DeleteValue(nm, False)

@@ -73,18 +73,18 @@ Module rnmRetriever
                 If EndFlag = False Then
                     Dim MyTh2 As System.Threading.Thread
                     MyTh2 = New System.Threading.Thread( _
-                        New System.Threading.ThreadStart(AddressOf Receive))
+                        New System.Threading.ParameterizedThreadStart(AddressOf Receive))
                     MyTh2.IsBackground = True
-                    MyTh2.Start()
+                    MyTh2.Start(mySock)
                 End If
             End If
 
         Loop
     End Sub
 
-    Private Sub Receive()
+    Private Sub Receive(ByVal Sock As Socket)
         Dim disconnected As Boolean = False
-        Dim ns As NetworkStream = New NetworkStream(mySock)
+        Dim ns As NetworkStream = New NetworkStream(Sock, True)
         Dim ms As MemoryStream = New MemoryStream
         Dim totalBytes As Int32 = 0
         Dim resBytes(4096) As Byte
@@ -109,7 +109,8 @@ Module rnmRetriever
                     Exit Do
                 End If
                 ms.Write(resBytes, 0, resSize)
-            Loop While ns.DataAvailable
+                ' 19項目そろうまでは、続きを最大1秒待つ
+            Loop While ns.DataAvailable OrElse (Split(resSb.GetString(ms.ToArray), vbTab).Length < 19 AndAlso Sock.Poll(1000000, SelectMode.SelectRead))
 
             If disconnected = False Then
                 Dim resMsg As String = resSb.GetString(ms.ToArray)
@@ -176,7 +177,7 @@ Module rnmRetriever
             LogFmt.FileSize = Integer.Parse(swk(9))
             LogFmt.UserName = swk(10)
             If LenB(LogFmt.UserName) > 64 Then
-                LogFmt.UserName = MidB(LogFmt.UserName, 1, 32)
+                LogFmt.UserName = MidB(LogFmt.UserName, 1, 64)
             End If
             LogFmt.UserName = LogFmt.UserName.Replace("'", "''")
             LogFmt.MachineName = swk(11)
@@ -200,6 +201,8 @@ Module rnmRetriever
             End If
             LogFmt.NewFileName = LogFmt.NewFileName.Replace("'", "''")
 
+            ' ここからの失敗は NG を返し、ウォッチャーが記録を残して後で送り直す
+            Rcode = "NG"
             If MultiDBFunction.DBOpen1(cn, DBName, DBPath, "601", ErrCode) = False Then
                 Exit Sub
             End If
