@@ -200,6 +200,12 @@ Partial Public Class ConsoleTests
         Assert.Equal(6, shown.Length)
         Assert.Contains("ユーザ:alice  マシン:pc1  部署:営業", shown(0))
         Assert.Contains("ユーザ:bob  マシン:pc1  部署:未所属", shown(4))
+
+        ' The users checked are shown also when the database holds no sections.
+        Fill("DELETE FROM SectionInfo")
+        Choose("ButtonUserAssign", 1, "bob")
+        ClickAnswering("btnReRead", "Yes")
+        Assert.Equal(2, Lines("lbUIchiran").Length)
     End Sub
 
     <Fact>

@@ -44,8 +44,7 @@ Partial Public Class frmConsole
                     If UserAssignKind = 3 Then SecCnt = SectionInfoCnt
                     If SecCnt > 0 Then
                         For si = 1 To SecCnt
-                            ' With no section rows no user is queried, whatever the kind.
-                            If SectionInfoCnt > 0 Then
+                            If UserInfoCnt > 0 Then
                                 For sj = 1 To UserInfoCnt
                                     yes = False
                                     If UserAssignKind >= 2 Then

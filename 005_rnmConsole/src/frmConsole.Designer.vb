@@ -1035,7 +1035,7 @@ Partial Class frmConsole
         '
         'OFD
         '
-        Me.OFD.DefaultExt = "*.csv"
+        Me.OFD.DefaultExt = "csv"
         Me.OFD.FileName = "OpenFileDialog1"
         Me.OFD.Filter = "CSVファイル(*.csv)|*.csv"
         '
