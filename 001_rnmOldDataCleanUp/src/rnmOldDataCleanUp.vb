@@ -75,7 +75,7 @@ Module rnmOldDataCleanUp
 
             ' The cutoff is recomputed on every pass, so it moves forward with the clock.
             Dim DeleteDate As Date = Now.AddMonths(-(TimerMonth))
-            WhereStr = "OparationDate < #" & Format(DeleteDate, "") & "#"
+            WhereStr = "OparationDate < #" & DeleteDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#"
 
             '曜日指定あり且つ今日（日時）でないなら、次のループへ
             If (TimerDay = 0 Or TimerDay = Now.DayOfWeek + 1) Then
@@ -287,12 +287,12 @@ Module rnmOldDataCleanUp
         End If
 
         ' Dates are matched within a one-second window. For example, 10:15:30.400 gives >=
-        ' 10:15:30 and < 10:15:31. ToString uses the current culture's date format.
-        Wh = Wh & "CreateDate >= #" & LogData.CreateDate.ToString & "# AND "
-        Wh = Wh & "CreateDate < #" & LogData.CreateDate.AddSeconds(1).ToString & "# AND "
+        ' 10:15:30 and < 10:15:31. The dates are written year first, whatever the culture.
+        Wh = Wh & "CreateDate >= #" & LogData.CreateDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
+        Wh = Wh & "CreateDate < #" & LogData.CreateDate.AddSeconds(1).ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
 
-        Wh = Wh & "UpdateDate >= #" & LogData.UpdateDate.ToString() & "# AND "
-        Wh = Wh & "UpdateDate < #" & LogData.UpdateDate.AddSeconds(1).ToString() & "# AND "
+        Wh = Wh & "UpdateDate >= #" & LogData.UpdateDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
+        Wh = Wh & "UpdateDate < #" & LogData.UpdateDate.AddSeconds(1).ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
 
         If LogData.DriveName <> "" Then
             Wh = Wh & "DriveName = '" & LogData.DriveName.Replace("'", "''") & "' AND "
