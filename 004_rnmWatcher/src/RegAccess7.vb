@@ -33,7 +33,9 @@ Module RegAccess7
             ByVal Param As String, ByVal Filename As String, ByRef Rslt As Boolean)
         Rslt = True
         Try
-            WritePrivateProfileString(ApName, KeyName, Param, Filename)
+            If WritePrivateProfileString(ApName, KeyName, Param, Filename) = 0 Then
+                Rslt = False
+            End If
         Catch ex As Exception
             Rslt = False
         End Try
@@ -92,8 +94,8 @@ Module RegAccess7
         Try
             Dim acl As FileSecurity = inf.GetAccessControl()
             Dim rule As New _
-              FileSystemAccessRule("Everyone", _
-                                   FileSystemRights.FullControl, _
+              FileSystemAccessRule(New Principal.SecurityIdentifier(Principal.WellKnownSidType.BuiltinUsersSid, Nothing), _
+                                   FileSystemRights.Read Or FileSystemRights.Write, _
                                    AccessControlType.Allow)
             acl.AddAccessRule(rule)
             inf.SetAccessControl(acl)
@@ -123,6 +125,9 @@ Module RegAccess7
     Public Function DeleteRegX(ByRef key As String, ByRef nm As String) As Boolean
         Dim regkey As RegistryKey
         regkey = Registry.CurrentUser.OpenSubKey(key, True)
+        If regkey Is Nothing Then
+            Return True
+        End If
         regkey.DeleteValue(nm, False)
         regkey.DeleteSubKey(nm, False)
         DeleteRegX = True   '戻り値

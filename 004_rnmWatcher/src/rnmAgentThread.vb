@@ -112,9 +112,9 @@ Module rnmAgentThread
         Dim res As Boolean
         Dim textToSend As String
         res = True
+        Dim tcp As New TcpClient
         Try
             SendStr = AData.SendArray(i)
-            Dim tcp As New TcpClient
             tcp.Connect(AData.IP, AData.PortNo)
             Dim ns As NetworkStream = tcp.GetStream()
             Dim sendEncoding As Encoding = Encoding.UTF8
@@ -127,6 +127,7 @@ Module rnmAgentThread
                 Dim resSize As Integer = ns.Read(resBytes, 0, resBytes.Length)
                 If resSize = 0 Then
                     res = False
+                    tcp.Close()
                     Return res
                 End If
                 ms.Write(resBytes, 0, resSize)
@@ -140,6 +141,7 @@ Module rnmAgentThread
             tcp.Close()
         Catch
             res = False
+            tcp.Close()
         End Try
         Return res
     End Function
