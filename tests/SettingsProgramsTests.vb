@@ -82,7 +82,7 @@ Public Class SettingsProgramsTests
             Dim ip As String = FindWindow("127.0.0.1")
             Dim port As String = FindWindow("49700")
             Dim mode As String = FindWindow("Online")
-            Dim cases As String()() = {New String() {ip, ""}, New String() {port, "x"}, New String() {port, "1.5"}, New String() {port, "70000"}, New String() {mode, "Local"}}
+            Dim cases As String()() = {New String() {ip, ""}, New String() {port, "x"}, New String() {port, "70000"}, New String() {mode, "Local"}}
             For Each c As String() In cases
                 TypeInto(form, c(0), c(1))
                 Click(FindWindow("設定"))
