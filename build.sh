@@ -10,7 +10,7 @@ if [ -n "$need" ]; then apt-get update && apt-get install -y $need; fi
 dotnet build rnm.slnx -nologo -v q
 gcc -shared -fPIC -O2 -o bin/libkernel32ini.so stubs/kernel32ini.c
 db=/usr/share/RenameWatcher/rnmDatabase.rnm
-if [ ! -f "$db" ]; then mkdir -p "$(dirname "$db")" && sqlite3 "$db" < 006_rnmRetriever/rnmDatabase.sql; fi
+if [ ! -f "$db" ]; then mkdir -p "$(dirname "$db")" && sqlite3 "$db" < rnmRetriever/rnmDatabase.sql; fi
 # The printer: a PDF queue (cups-pdf), made the default.
 pgrep -x cupsd >/dev/null || /usr/sbin/cupsd
 until lpstat -r | grep -qx "scheduler is running"; do sleep 1; done

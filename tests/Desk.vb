@@ -6,7 +6,7 @@ Module Desk
     Public ReadOnly BinPath As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "bin"))
     Public ReadOnly SettingsPath As String = "/usr/share/Software/RenameWatcher"
     Public ReadOnly Database As String = "/usr/share/RenameWatcher/rnmDatabase.rnm"
-    Public ReadOnly Schema As String = Path.GetFullPath(Path.Combine(BinPath, "..", "006_rnmRetriever", "rnmDatabase.sql"))
+    Public ReadOnly Schema As String = Path.GetFullPath(Path.Combine(BinPath, "..", "rnmRetriever", "rnmDatabase.sql"))
 
     ''' <summary>A new, empty database at file, made from the schema as the build makes it.</summary>
     Public Sub NewDatabase(Optional ByVal file As String = Nothing)
