@@ -14,9 +14,6 @@ Module ServerData
     Public Const RegPort As String = "PortNo"
     Public Const regMode As String = "Mode"
 
-    ''' <summary>
-    ''' main uses these names as literals, so the values here must stay identical to them.
-    ''' </summary>
     Public Const RegCleanUpEndRequest As String = "CleanUpEndRequerst"
     Public Const RegCleanUpworking As String = "CleanUpworking"
 

@@ -33,19 +33,15 @@ Module rnmOldDataCleanUp
         Do While True
 
             '終了フレップセット中か？
-            Dim Swkey As String = "Software\RenameWatcher\Server"
-            Dim StrData As String = "CleanUpEndRequerst"
             ' The stop request is reset to "0" before exiting, so the next start is not
             ' stopped at once.
-            If GetReg(Swkey, StrData) = "1" Then
-                Swkey = "Software\RenameWatcher\Server"
-                StrData = "CleanUpEndRequerst"
-                SetReg(Swkey, StrData, "0")
+            If GetReg(RegKey, RegCleanUpEndRequest) = "1" Then
+                SetReg(RegKey, RegCleanUpEndRequest, "0")
                 End
             End If
 
             'ｸﾘｰﾝｱｯﾌﾟ開始時刻
-            RegWk = GetReg("Software\RenameWatcher\Server", "RegTimerTime")
+            RegWk = GetReg(RegKey, RegTimerTime)
             If RegWk <> "" Then
                 ' Hour of day, 0 to 23, compared with Now.Hour; the default is 3.
                 TimerTime = Integer.Parse(RegWk)
@@ -54,7 +50,7 @@ Module rnmOldDataCleanUp
             End If
 
             'ｸﾘｰﾝｱｯﾌﾟ開始 曜日 （0:毎日）
-            RegWk = GetReg("Software\RenameWatcher\Server", "RegTimerDay")
+            RegWk = GetReg(RegKey, RegTimerDay)
             If RegWk <> "" Then
                 ' 0 means every day; otherwise 1 to 7 match DayOfWeek + 1, so 1 is Sunday and
                 ' the default 2 is Monday.
@@ -64,7 +60,7 @@ Module rnmOldDataCleanUp
             End If
 
             '指定月より古いデータは削除
-            RegWk = GetReg("Software\RenameWatcher\Server", "RegTimerMonth")
+            RegWk = GetReg(RegKey, RegTimerMonth)
             If RegWk <> "" Then
                 TimerMonth = Integer.Parse(RegWk)
             Else
@@ -90,20 +86,14 @@ Module rnmOldDataCleanUp
 
                         If DBPath <> "" Then
                             '終了フラグセット中か？
-                            Swkey = "Software\RenameWatcher\Server"
-                            StrData = "CleanUpEndRequerst"
-                            If GetReg(Swkey, StrData) = "1" Then
-                                Swkey = "Software\RenameWatcher\Server"
-                                StrData = "CleanUpEndRequerst"
-                                SetReg(Swkey, StrData, "0")
+                            If GetReg(RegKey, RegCleanUpEndRequest) = "1" Then
+                                SetReg(RegKey, RegCleanUpEndRequest, "0")
                                 End
                             End If
 
                             ' Set to "1" for the duration of the delete and compaction, and
                             ' set back to "0" after CompactDB.
-                            Swkey = "Software\RenameWatcher\Server"
-                            StrData = "CleanUpworking"
-                            SetReg(Swkey, StrData, "1")
+                            SetReg(RegKey, RegCleanUpworking, "1")
 
                             If DBOpen(cn1, DBName, DBPath, "1") = False Then
                                 End
@@ -145,9 +135,7 @@ Module rnmOldDataCleanUp
 
                             CompactDB("6")
 
-                            Swkey = "Software\RenameWatcher\Server"
-                            StrData = "CleanUpworking"
-                            SetReg(Swkey, StrData, "0")
+                            SetReg(RegKey, RegCleanUpworking, "0")
 
                         Else
                             'ログパスが空の場合は処理を行わない
