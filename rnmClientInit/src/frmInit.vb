@@ -2,27 +2,27 @@ Public Class frmInit
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         If (txtIP.Text = "") Then
-            MsgBox("IPアドレス又はホスト名の指定が正しくありません。", MsgBoxStyle.OkOnly, "rnmClientInit")
+            MsgBox("IPアドレス又はホスト名の指定が正しくありません。", MsgBoxStyle.OkOnly, Titlex)
             Exit Sub
         End If
         IP = txtIP.Text
 
-        Dim PortCount As Integer
-        If (txtPort.Text = "" Or IsNumeric(txtPort.Text) = False Or Integer.TryParse(txtPort.Text, PortCount) = False) Then
-            MsgBox("ポート番号の指定が正しくありません。", MsgBoxStyle.OkOnly, "rnmClientInit")
+        Dim PortNo As Integer
+        If (txtPort.Text = "" Or IsNumeric(txtPort.Text) = False Or Integer.TryParse(txtPort.Text, PortNo) = False) Then
+            MsgBox("ポート番号の指定が正しくありません。", MsgBoxStyle.OkOnly, Titlex)
             Exit Sub
         End If
         Port = txtPort.Text
-        PortCount = Integer.Parse(Port)
+        PortNo = Integer.Parse(Port)
         ' Only 1 to 65535 passes; the empty Then branch sends every other value to the message.
-        If (PortCount >= 1 And PortCount <= 65535) Then
+        If (PortNo >= 1 And PortNo <= 65535) Then
         Else
-            MsgBox("ポート番号の範囲が正しくありません。", MsgBoxStyle.OkOnly, "rnmClientInit")
+            MsgBox("ポート番号の範囲が正しくありません。", MsgBoxStyle.OkOnly, Titlex)
             Exit Sub
         End If
 
         If (cmbMode.Text <> "Online" And cmbMode.Text <> "Offline") Then
-            MsgBox("モードの指定が正しくありません。", MsgBoxStyle.OkOnly, "rnmClientInit")
+            MsgBox("モードの指定が正しくありません。", MsgBoxStyle.OkOnly, Titlex)
             Exit Sub
         End If
         Mode = cmbMode.Text

@@ -32,42 +32,30 @@ Module rnmClientInit
         ClientData.ApPath = Application.StartupPath
 
         SetFlag = True
-        Dim key As String
-        key = "Software\RenameWatcher\Client"
-        Dim nm As String
-        nm = "wkDir"
-        ClientData.RegWk = GetRegX(key, nm)
+        ClientData.RegWk = GetRegX(RegKey, "wkDir")
         If ClientData.RegWk <> "" Then
             If File.Exists(ClientData.RegWk & "\rnmClientInit.ini") Then
                 File.Copy(ClientData.RegWk & "\rnmClientInit.ini", Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\RenameWatcher\Client\rnmClientInit.ini", True)
             End If
-            key = "Software\RenameWatcher\Client"
-            nm = "wkDir"
-            DeleteRegX(key, nm)
+            DeleteRegX(RegKey, "wkDir")
             SetFlag = False
         End If
 
-        key = "Software\RenameWatcher\Client"
-        nm = "Mode"
-        ClientData.RegWk = GetReg(key, nm)
+        ClientData.RegWk = GetReg(RegKey, RegMode)
         If ClientData.RegWk = "" Then
             SetFlag = False
         Else
             AData.Mode = ClientData.RegWk
         End If
 
-        key = "Software\RenameWatcher\Client"
-        nm = "IP"
-        ClientData.RegWk = GetReg(key, nm)
+        ClientData.RegWk = GetReg(RegKey, RegIP)
         If ClientData.RegWk = "" Then
             SetFlag = False
         Else
             AData.IP = ClientData.RegWk
         End If
 
-        key = "Software\RenameWatcher\Client"
-        nm = "Port"
-        ClientData.RegWk = GetReg(key, nm)
+        ClientData.RegWk = GetReg(RegKey, RegPort)
         If ClientData.RegWk = "" Then
             SetFlag = False
         Else
@@ -76,17 +64,16 @@ Module rnmClientInit
 
         Dim Wk As New StringBuilder
         Wk.Capacity = 256
-        Dim lpSecName As String
-        Dim lpPrivName As String
-        Dim ret As Integer
+        Dim lpFileName As String
+        Dim lpKeyName As String
 
-        lpSecName = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\RenameWatcher\Client\rnmClientInit.ini"
+        lpFileName = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\RenameWatcher\Client\rnmClientInit.ini"
 
         If SetFlag = False Then
             AData.Mode = "Online"                 '運用モート
             Try
-                lpPrivName = "rnmMode"
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.Mode, Wk, Wk.Capacity, lpSecName)
+                lpKeyName = "rnmMode"
+                GetPrivateProfileString("NETSECTION", lpKeyName, AData.Mode, Wk, Wk.Capacity, lpFileName)
 
                 AData.Mode = Wk.ToString
             Catch ex As Exception
@@ -94,16 +81,16 @@ Module rnmClientInit
 
             AData.IP = "127.0.0.1"
             Try
-                lpPrivName = "rnmIPAddress"                         'IPアトレス
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.IP, Wk, Wk.Capacity, lpSecName)
+                lpKeyName = "rnmIPAddress"                         'IPアトレス
+                GetPrivateProfileString("NETSECTION", lpKeyName, AData.IP, Wk, Wk.Capacity, lpFileName)
 
                 AData.IP = Wk.ToString
             Catch ex As Exception
             End Try
             AData.Port = "49700"
             Try
-                lpPrivName = "rnmPortNo"                                'ホート番号=49700
-                ret = GetPrivateProfileString("NETSECTION", lpPrivName, AData.Port, Wk, Wk.Capacity, lpSecName)
+                lpKeyName = "rnmPortNo"                                'ホート番号=49700
+                GetPrivateProfileString("NETSECTION", lpKeyName, AData.Port, Wk, Wk.Capacity, lpFileName)
 
                 AData.Port = Wk.ToString
             Catch ex As Exception
