@@ -28,11 +28,10 @@ Module RegAccess7
     Private Function GetIni(ByVal ApName As String, ByVal KeyName As String, ByVal Defaults As String, ByVal Filename As String) As String
         'iniファイルを読み込む
         Dim wk As String
-        Dim rtn As Integer
         GetIni = ""
         Try
             wk = Space$(255)
-            rtn = GetPrivateProfileString(ApName, KeyName, Defaults, wk, Len(wk), Filename)
+            GetPrivateProfileString(ApName, KeyName, Defaults, wk, Len(wk), Filename)
             GetIni = Left$(wk, InStr(wk, Chr(0)) - 1)
         Catch ex As Exception
 
@@ -65,22 +64,22 @@ Module RegAccess7
     '------------------------------------------------------------------
 
     Public Sub AccessRightChange(ByVal Path As String)
-        Dim dirI As System.IO.FileInfo = New System.IO.FileInfo(Path)
+        Dim fileI As System.IO.FileInfo = New System.IO.FileInfo(Path)
         Try
             'アクセスコントロールを取得する
-            Dim dirAcs As System.Security.AccessControl.FileSecurity = dirI.GetAccessControl()
+            Dim fileAcs As System.Security.AccessControl.FileSecurity = fileI.GetAccessControl()
             '新しいアクセス権限を作成する
             Dim rule As New System.Security.AccessControl.FileSystemAccessRule(New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing), _
                         System.Security.AccessControl.FileSystemRights.Read Or System.Security.AccessControl.FileSystemRights.Write, _
                         System.Security.AccessControl.AccessControlType.Allow)
             'アクセス権限を追加する
-            dirAcs.AddAccessRule(rule)
+            fileAcs.AddAccessRule(rule)
             'アクセスコントロールを適用する
-            dirI.SetAccessControl(dirAcs)
+            fileI.SetAccessControl(fileAcs)
         Catch ex As Exception
             Windows.Forms.MessageBox.Show(ex.Message)
         End Try
-        dirI = Nothing
+        fileI = Nothing
     End Sub
 
     Function SetReg(ByRef key As String, ByRef nm As String, ByRef data As String) As Boolean

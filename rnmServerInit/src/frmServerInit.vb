@@ -4,10 +4,10 @@ Public Class frmServerInit
     Dim Port As String
 
     Private Sub frmServerInit_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ServerData.RegWk = RegAccess7.GetReg("Software\RenameWatcher\Server", "PortNo")
+        ServerData.RegWk = RegAccess7.GetReg(RegKey, RegPort)
         If ServerData.RegWk = "" Then
             txtPort.Text = "49700"
-            RegAccess7.SetReg("Software\RenameWatcher\Server", "PortNo", "49700")
+            RegAccess7.SetReg(RegKey, RegPort, "49700")
             ' DBパス
             ServerData.DBPath = System.Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\" & "RenameWatcher"
             ' フルパス
@@ -33,7 +33,7 @@ Public Class frmServerInit
             Exit Sub
         End If
         If PortNo >= 1 And PortNo <= 65535 Then
-            RegAccess7.SetReg("Software\RenameWatcher\Server", "PortNo", Port)
+            RegAccess7.SetReg(RegKey, RegPort, Port)
             End
         Else
             MsgBox("ポート番号の範囲が正しくありません。", , "rnmServerInit")
