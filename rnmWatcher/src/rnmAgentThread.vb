@@ -10,22 +10,13 @@ Imports System.Security.AccessControl
 
 Module rnmAgentThread
     Public Sub AgentThread()
-        Dim AppSetting As AppSettingsReader = New AppSettingsReader
-        Dim kw = ""
-        Dim nm = ""
         'サーバーエラーの時、サーバーに飛ばさずローカルに落とす。
 
-        kw = "Software\RenameWatcher\Client"
-        nm = "ErrEnd"
-        If RegAccess7.GetReg(kw, nm) = "" Then
-            kw = "Software\RenameWatcher\Client"
-            nm = "Mode"
-            ClientData.RegWk = RegAccess7.GetReg(kw, nm)
+        If RegAccess7.GetReg(RegKey, RegErrEnd) = "" Then
+            ClientData.RegWk = RegAccess7.GetReg(RegKey, RegMode)
             If ClientData.RegWk = "" Then
                 AData.Mode = "Local"
-                kw = "Software\RenameWatcher\Client"
-                nm = "Mode"
-                RegAccess7.SetReg(kw, nm, AData.Mode)
+                RegAccess7.SetReg(RegKey, RegMode, AData.Mode)
             Else
                 AData.Mode = ClientData.RegWk
             End If
@@ -35,18 +26,14 @@ Module rnmAgentThread
                     Exit Sub
                 Case "Offline"
                     AData.Mode = "Online"
-                    kw = "Software\RenameWatcher\Client"
-                    nm = "Mode"
-                    RegAccess7.SetReg(kw, nm, AData.Mode)
+                    RegAccess7.SetReg(RegKey, RegMode, AData.Mode)
                     SendServer()
                     Exit Sub
                 Case "Local"
                     '処理なし
                 Case Else
                     AData.Mode = "Local"
-                    kw = "Software\RenameWatcher\Client"
-                    nm = "Mode"
-                    RegAccess7.SetReg(kw, nm, AData.Mode)
+                    RegAccess7.SetReg(RegKey, RegMode, AData.Mode)
             End Select
         End If
     End Sub
@@ -84,16 +71,9 @@ Module rnmAgentThread
                                 My.Computer.FileSystem.WriteAllText( _
                                   AData.WkPath, AData.SendArray(j) + vbCrLf, True)
                             Next
-                            Dim kw = "Software\RenameWatcher\Client"
-                            Dim nm = "ErrEnd"
-                            Dim str = "1"
-                            RegAccess7.SetReg(kw, nm, str)
-                            nm = "ErrTime"
-                            str = Now().ToString
-                            RegAccess7.SetReg(kw, nm, str)
-                            nm = "Mode"
-                            str = "Offline"
-                            RegAccess7.SetReg(kw, nm, str)
+                            RegAccess7.SetReg(RegKey, RegErrEnd, "1")
+                            RegAccess7.SetReg(RegKey, RegErrTime, Now().ToString)
+                            RegAccess7.SetReg(RegKey, RegMode, "Offline")
                             Exit Sub
                         End If
                     End If
@@ -110,7 +90,7 @@ Module rnmAgentThread
     Private Function Send(ByVal i As Integer) As Boolean
         Dim SendStr As String
         Dim res As Boolean
-        Dim textToSend As String
+        Dim resMsg As String
         res = True
         Dim tcp As New TcpClient
         Try
@@ -132,9 +112,9 @@ Module rnmAgentThread
                 End If
                 ms.Write(resBytes, 0, resSize)
             Loop While ns.DataAvailable
-            textToSend = sendEncoding.GetString(ms.ToArray())
+            resMsg = sendEncoding.GetString(ms.ToArray())
             ms.Close()
-            If textToSend <> "OK" Then
+            If resMsg <> "OK" Then
                 res = False
             End If
             ns.Close()

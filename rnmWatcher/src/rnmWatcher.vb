@@ -68,11 +68,11 @@ Module rnmWatcher
         AData.IP = "127.0.0.1"
         AData.PortNo = 49700
         Try
-            ClientData.RegWk = RegAccess7.GetReg("Software\RenameWatcher\Client", "IP") ' 接続先のipアドレス
+            ClientData.RegWk = RegAccess7.GetReg(RegKey, RegIP) ' 接続先のipアドレス
             If ClientData.RegWk <> "" Then
                 AData.IP = ClientData.RegWk
             End If
-            ClientData.RegWk = RegAccess7.GetReg("Software\RenameWatcher\Client", "Port")
+            ClientData.RegWk = RegAccess7.GetReg(RegKey, RegPort)
             If ClientData.RegWk <> "" Then
                 AData.PortNo = Integer.Parse(ClientData.RegWk)
             End If
@@ -159,7 +159,7 @@ IGNORE:
         End If
         For LoopCnt = 1 To 10
             If ProcessAliveCheck(ExeName, ExeName.Length, procID) = Fork Then Exit Sub  '目的通りに動作している
-            System.Threading.Thread.Sleep(MaxSSS) '1秒待つ
+            System.Threading.Thread.Sleep(1000) '1秒待つ
         Next
     End Sub
 End Module
