@@ -88,9 +88,9 @@ Module rnmRetriever
         Dim ms As MemoryStream = New MemoryStream
         Dim totalBytes As Int32 = 0
         Dim resBytes(4096) As Byte
-        Dim resSb As Encoding
+        Dim resEncoding As Encoding
 
-        resSb = ASCIIEncoding.UTF8
+        resEncoding = Encoding.UTF8
 
         If EndFlag = True Then
             Exit Sub
@@ -110,10 +110,10 @@ Module rnmRetriever
                 End If
                 ms.Write(resBytes, 0, resSize)
                 ' 19項目そろうまでは、続きを最大1秒待つ
-            Loop While ns.DataAvailable OrElse (Split(resSb.GetString(ms.ToArray), vbTab).Length < 19 AndAlso Sock.Poll(1000000, SelectMode.SelectRead))
+            Loop While ns.DataAvailable OrElse (Split(resEncoding.GetString(ms.ToArray), vbTab).Length < 19 AndAlso Sock.Poll(1000000, SelectMode.SelectRead))
 
             If disconnected = False Then
-                Dim resMsg As String = resSb.GetString(ms.ToArray)
+                Dim resMsg As String = resEncoding.GetString(ms.ToArray)
                 Dim Rcode As String
                 Rcode = "OK"
                 Receivemtx.WaitOne()
@@ -122,7 +122,7 @@ Module rnmRetriever
 
                 Application.DoEvents()
                 Dim byteStr As Byte()
-                byteStr = resSb.GetBytes(Rcode)
+                byteStr = resEncoding.GetBytes(Rcode)
                 ns.Write(byteStr, 0, byteStr.Length)
                 ns.Flush()
             End If
@@ -463,7 +463,7 @@ L0:
 
         Dim ResultLength As Integer
         Dim SJIS As Encoding = Encoding.GetEncoding("Shift-JIS")
-        B = CType(Array.CreateInstance(GetType(Byte), Length), Byte())
+        B = New Byte(Length - 1) {}
         Array.Copy(SJIS.GetBytes(str), Start - 1, B, 0, Length)
         Dim st1 As String = SJIS.GetString(B)
         ResultLength = Encoding.GetEncoding("Shift_JIS").GetByteCount(st1) - Start + 1
