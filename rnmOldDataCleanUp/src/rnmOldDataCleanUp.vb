@@ -71,7 +71,7 @@ Module rnmOldDataCleanUp
 
             ' The cutoff is recomputed on every pass, so it moves forward with the clock.
             Dim DeleteDate As Date = Now.AddMonths(-(TimerMonth))
-            WhereStr = "OparationDate < #" & DeleteDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "#"
+            WhereStr = "OparationDate < #" & JetDate(DeleteDate) & "#"
 
             '曜日指定あり且つ今日（日時）でないなら、次のループへ
             If (TimerDay = 0 Or TimerDay = Now.DayOfWeek + 1) Then
@@ -276,11 +276,11 @@ Module rnmOldDataCleanUp
 
         ' Dates are matched within a one-second window. For example, 10:15:30.400 gives >=
         ' 10:15:30 and < 10:15:31. The dates are written year first, whatever the culture.
-        Wh = Wh & "CreateDate >= #" & LogData.CreateDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
-        Wh = Wh & "CreateDate < #" & LogData.CreateDate.AddSeconds(1).ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
+        Wh = Wh & "CreateDate >= #" & JetDate(LogData.CreateDate) & "# AND "
+        Wh = Wh & "CreateDate < #" & JetDate(LogData.CreateDate.AddSeconds(1)) & "# AND "
 
-        Wh = Wh & "UpdateDate >= #" & LogData.UpdateDate.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
-        Wh = Wh & "UpdateDate < #" & LogData.UpdateDate.AddSeconds(1).ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "# AND "
+        Wh = Wh & "UpdateDate >= #" & JetDate(LogData.UpdateDate) & "# AND "
+        Wh = Wh & "UpdateDate < #" & JetDate(LogData.UpdateDate.AddSeconds(1)) & "# AND "
 
         If LogData.DriveName <> "" Then
             Wh = Wh & "DriveName = '" & LogData.DriveName.Replace("'", "''") & "' AND "
@@ -296,6 +296,11 @@ Module rnmOldDataCleanUp
         Wh = Wh & "MachineName = '" & LogData.MachineName.Replace("'", "''") & "'"
 
     End Sub
+
+    ''' <summary>A date as Jet reads it inside #…#: year first, the same in every culture.</summary>
+    Private Function JetDate(ByVal d As Date) As String
+        Return d.ToString("yyyy/MM/dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+    End Function
 
     Private Function CompactDB(ByVal Sno As String) As Boolean
         Dim jetEng As New JRO.JetEngine
